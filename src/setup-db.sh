@@ -1,0 +1,11 @@
+#!/usr/bin/env bash
+# Starts PostgreSQL, creates the role and the database when missing, and loads the schema. Idempotent.
+set -e
+here=$(cd "$(dirname "$0")" && pwd)
+pg_ctlcluster 15 main start 2>/dev/null || true
+until su postgres -c "pg_isready -q"; do sleep 1; done
+su postgres -c "psql -tAc \"SELECT 1 FROM pg_roles WHERE rolname='selrafen'\"" | grep -q 1 ||
+  su postgres -c "psql -qc \"CREATE ROLE selrafen LOGIN PASSWORD 'selrafen'\""
+su postgres -c "psql -tAc \"SELECT 1 FROM pg_database WHERE datname='selrafen'\"" | grep -q 1 ||
+  su postgres -c "psql -qc 'CREATE DATABASE selrafen OWNER selrafen'"
+PGPASSWORD=selrafen psql -q -h localhost -U selrafen -d selrafen -v ON_ERROR_STOP=1 -f "$here/schema.sql"
