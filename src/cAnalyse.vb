@@ -437,7 +437,7 @@ Partial Public Class cAnalyse
                 End If
 
                 row = startRowHitParade
-                Dim rd As SqlClient.SqlDataReader = .ExecReader
+                Dim rd As Data.Common.DbDataReader = .ExecReader
                 ' The chain-wide best sellers fill columns 0 and 1 of every sheet from
                 ' startRowHitParade down.
                 Do While rd.Read()

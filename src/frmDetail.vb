@@ -173,11 +173,11 @@ Public Class frmDetail
                         If stoLigne IsNot Nothing AndAlso stoLigne.sto <> 0 Then
                             If (lPAM.Where(Function(x) x.idMod = ligne.idMod And x.idCoul = ligne.idCoul).Count > 1) Then
                                 l.Clear()
-                                For Each pam In lPAM.Where(Function(x) x.idMod = ligne.idMod And x.idCoul = ligne.idCoul)
+                                For Each pamLigne In lPAM.Where(Function(x) x.idMod = ligne.idMod And x.idCoul = ligne.idCoul)
                                     ' Keys are unique for one model/colour because lPAM is grouped
                                     ' by price. For example, stock rows at 45.50, 45.50, 45.50 and
                                     ' 47.00 give {45.5: 3, 47.0: 1}.
-                                    l.Add(CDbl(pam.prixAchatMoy), pam.cnt)
+                                    l.Add(CDbl(pamLigne.prixAchatMoy), pamLigne.cnt)
                                 Next
 
                                 ' Abort stops the whole scan and OK writes the chosen price. Any

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmImportBL
-    Inherits Solsys.slBase.frmBaseDlg
+    Inherits Syvoza.slBase.frmBaseDlg
 
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -21,7 +21,7 @@ Partial Class frmImportBL
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.ucBonSelector = New Solsys.slTools.ucFileSelector()
+        Me.ucBonSelector = New Syvoza.slTools.ucFileSelector()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.dtpDate = New C1.Win.C1Input.C1DateEdit()
         Me.lblRemise = New System.Windows.Forms.Label()
@@ -39,9 +39,9 @@ Partial Class frmImportBL
         '
         Me.ucBonSelector.CustomFilter = Nothing
         Me.ucBonSelector.FileName = ""
-        Me.ucBonSelector.FileSelectionType = Solsys.slTools.ucFileSelector.TypeRecherche.F_OFD
-        Me.ucBonSelector.Filter = Solsys.slTools.ucFileSelector.FilterType.ALL_FILES
-        Me.ucBonSelector.InitialDir = Solsys.slTools.ucFileSelector.RepertoirInitial.Current
+        Me.ucBonSelector.FileSelectionType = Syvoza.slTools.ucFileSelector.TypeRecherche.F_OFD
+        Me.ucBonSelector.Filter = Syvoza.slTools.ucFileSelector.FilterType.ALL_FILES
+        Me.ucBonSelector.InitialDir = Syvoza.slTools.ucFileSelector.RepertoirInitial.Current
         Me.ucBonSelector.IsOptional = False
         Me.ucBonSelector.Location = New System.Drawing.Point(11, 11)
         Me.ucBonSelector.LongDesc = "Fichier contenant les bons"
@@ -165,7 +165,7 @@ Partial Class frmImportBL
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents ucBonSelector As Solsys.slTools.ucFileSelector
+    Friend WithEvents ucBonSelector As Syvoza.slTools.ucFileSelector
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Protected Friend WithEvents dtpDate As C1.Win.C1Input.C1DateEdit
     Protected Friend WithEvents lblRemise As System.Windows.Forms.Label

@@ -2,7 +2,7 @@
 ''' Boite de dialogue aui se lance lors de la réception des bons de l'espace client.
 ''' </summary>
 Public Class frmImportBL
-    Inherits Solsys.slBase.frmBaseDlg
+    Inherits Syvoza.slBase.frmBaseDlg
 
     Public ReadOnly Property fileName As String
         Get
@@ -68,11 +68,11 @@ Public Class frmImportBL
     End Sub
 
     Protected Overrides Sub SaveDialogOptions()
-        Solsys.slBase.defs.gDialogOptMgr.SetOption(Me, Me.chkPointe)
+        Syvoza.slBase.defs.gDialogOptMgr.SetOption(Me, Me.chkPointe)
     End Sub
 
     Protected Overrides Sub LoadDialogOptions()
-        Solsys.slBase.defs.gDialogOptMgr.GetOption(Me, Me.chkPointe, True)
+        Syvoza.slBase.defs.gDialogOptMgr.GetOption(Me, Me.chkPointe, True)
     End Sub
 
 End Class
