@@ -61,9 +61,9 @@ Partial Class frmSiege
         Me.gfCASiege.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.gfCASiege.AutoGenerateColumns = False
-        Me.gfCASiege.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gfCASiege.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.gfCASiege.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.mois, Me.ca, Me.nbrJours})
+        Me.gfCASiege.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gfCASiege.DataSource = Me.CABindingSource
         Me.gfCASiege.Location = New System.Drawing.Point(15, 25)
         Me.gfCASiege.Name = "gfCASiege"
@@ -106,9 +106,9 @@ Partial Class frmSiege
         Me.gvSalaries.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.gvSalaries.AutoGenerateColumns = False
-        Me.gvSalaries.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gvSalaries.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.gvSalaries.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.id, Me.nom, Me.prenom, Me.salaireJ, Me.dateE, Me.dateS})
+        Me.gvSalaries.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gvSalaries.DataSource = Me.SalairesBindingSource
         Me.gvSalaries.Location = New System.Drawing.Point(315, 25)
         Me.gvSalaries.Name = "gvSalaries"

@@ -54,3 +54,10 @@ CREATE OR REPLACE FUNCTION updatestockpa(idmod int, idtaille int, idcoul int, pa
     WHERE a.id = s.idart AND a.idmod = $1 AND a.idcoul = $3 AND ($2 = 0 OR a.idtaille = $2);
     SELECT 0
 $$;
+
+-- LINQ to SQL compares bit columns with 1 and 0, as SQL Server does.
+CREATE OR REPLACE FUNCTION bool_eq_int(boolean, int) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT $1 = ($2 <> 0)';
+DO $$ BEGIN
+    CREATE OPERATOR = (LEFTARG = boolean, RIGHTARG = int, FUNCTION = bool_eq_int);
+EXCEPTION WHEN duplicate_function THEN NULL;
+END $$;

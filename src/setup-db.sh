@@ -8,4 +8,4 @@ su postgres -c "psql -tAc \"SELECT 1 FROM pg_roles WHERE rolname='selrafen'\"" |
   su postgres -c "psql -qc \"CREATE ROLE selrafen LOGIN PASSWORD 'selrafen'\""
 su postgres -c "psql -tAc \"SELECT 1 FROM pg_database WHERE datname='selrafen'\"" | grep -q 1 ||
   su postgres -c "psql -qc 'CREATE DATABASE selrafen OWNER selrafen'"
-PGPASSWORD=selrafen psql -q -h localhost -U selrafen -d selrafen -v ON_ERROR_STOP=1 -f "$here/schema.sql"
+PGOPTIONS="--client-min-messages=warning" PGPASSWORD=selrafen psql -q -h localhost -U selrafen -d selrafen -v ON_ERROR_STOP=1 -f "$here/schema.sql"

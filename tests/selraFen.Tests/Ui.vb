@@ -84,12 +84,23 @@ Public Class Ui
     End Sub
 
     Private Shared Sub Tick(sender As Object, e As EventArgs)
-        Dim open = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso f.Modal AndAlso Not handled.Contains(f)).ToList()
+        Dim open = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso f.Modal AndAlso f.DialogResult = DialogResult.None AndAlso Not handled.Contains(f)).ToList()
         If open.Count = 0 Then unexpectedSince = Date.MaxValue : Return
         Dim top = open.Last()
         If pending.Count > 0 AndAlso pending.Peek().Item1.Invoke(top) Then
             handled.Add(top)
-            pending.Dequeue().Item2.Invoke(top)
+            Dim act = pending.Dequeue().Item2
+            ' Posted, not run in the tick: an answer may open another dialog, which this timer answers too.
+            top.BeginInvoke(New MethodInvoker(Sub()
+                                                  Try
+                                                      act(top)
+                                                      handled.Remove(top)
+                                                  Catch ex As Exception
+                                                      ' A failed answer is reported by the test, and its dialog is closed.
+                                                      Unexpected.Add(top.Text & ": " & ex.ToString())
+                                                      If top.Visible Then top.DialogResult = DialogResult.Cancel
+                                                  End Try
+                                              End Sub))
             Return
         End If
         ' A dialog that no answer fits is noted and closed after a while, so that the test ends.
