@@ -28,6 +28,40 @@ Namespace slBase
             MyBase.OnLoad(e)
             LoadDialogOptions()
         End Sub
+        ' Mono closes a dialog as soon as a button gives it its result, before the button's Click handlers
+        ' run. The close waits for them, so that a handler that puts the result back to None keeps the
+        ' dialog open, as on Windows.
+        Private refused, closeNow As Boolean
+        Public Shadows Property DialogResult As DialogResult
+            Get
+                Return MyBase.DialogResult
+            End Get
+            Set(value As DialogResult)
+                refused = value = DialogResult.None
+                MyBase.DialogResult = value
+            End Set
+        End Property
+        Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
+            If Modal AndAlso Not closeNow AndAlso MyBase.DialogResult <> DialogResult.None Then
+                Dim result = MyBase.DialogResult
+                refused = False
+                e.Cancel = True
+                Dim wait As New Timer With {.Interval = 20}
+                AddHandler wait.Tick, Sub()
+                                          ' Waits for the handlers, and for any message box they show.
+                                          Dim forms = Application.OpenForms.Cast(Of Form).ToList()
+                                          If forms.Skip(forms.IndexOf(Me) + 1).Any(Function(f) f.Modal AndAlso f.Visible) Then Return
+                                          wait.Dispose()
+                                          If refused Then Return
+                                          closeNow = True
+                                          MyBase.DialogResult = result
+                                          closeNow = False
+                                      End Sub
+                wait.Start()
+                Return
+            End If
+            MyBase.OnFormClosing(e)
+        End Sub
         Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
             If DialogResult = DialogResult.OK Then SaveDialogOptions()
             MyBase.OnFormClosed(e)

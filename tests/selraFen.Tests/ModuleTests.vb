@@ -82,3 +82,31 @@ Public Class EntretientTests
         Assert.That(Codes(), [Is].EqualTo({7L}))
     End Sub
 End Class
+
+Public Class DatesDialogTests
+    Inherits JobTest
+
+    <Test> Public Sub OkNeedsBothCriteriaAndSavesTheChoices()
+        Db.Exec("INSERT INTO critere (nom) VALUES ('Accessoires'), ('Nouveautés')")
+        Dim configFile = IO.Path.Combine(Application.StartupPath, "SelraFen.config.xml")
+        IO.File.Delete(configFile)
+        frmDetail.InitModule()
+        Ui.Answer(Of frmDates)(Sub(f)
+                                   Assert.That(Ui.Find(Of ComboBox)(f, "cbCritHitP").Items.Count, [Is].EqualTo(2))
+                                   f.CritAccessoires = 1
+                                   f.StartDateN = #2/1/2026#
+                                   Ui.Find(Of Button)(f, "btOK").PerformClick()
+                               End Sub)
+        Ui.Msg(DialogResult.OK)
+        Ui.Answer(Of frmDates)(Sub(f)
+                                   f.CritHitParade = 2
+                                   Ui.Find(Of Button)(f, "btOK").PerformClick()
+                               End Sub)
+        Ui.Shops()
+        frmDetail.Analyse()
+        Assert.That(Ui.Messages.Single(), Does.Contain("La saisie des critères est obligatoire"))
+        Dim xml = XDocument.Load(configFile).Root
+        Assert.That({xml.Element("idCritHitParade").Value, xml.Element("idCritAccessoires").Value, xml.Element("StartDateN").Value},
+                    [Is].EqualTo({"2", "1", "2026-02-01T00:00:00"}))
+    End Sub
+End Class
