@@ -43,24 +43,26 @@ Namespace slBase
         End Property
         Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
             If Modal AndAlso Not closeNow AndAlso MyBase.DialogResult <> DialogResult.None Then
-                Dim result = MyBase.DialogResult
+                pendingResult = MyBase.DialogResult
                 refused = False
                 e.Cancel = True
-                Dim wait As New Timer With {.Interval = 20}
-                AddHandler wait.Tick, Sub()
-                                          ' Waits for the handlers, and for any message box they show.
-                                          Dim forms = Application.OpenForms.Cast(Of Form).ToList()
-                                          If forms.Skip(forms.IndexOf(Me) + 1).Any(Function(f) f.Modal AndAlso f.Visible) Then Return
-                                          wait.Dispose()
-                                          If refused Then Return
-                                          closeNow = True
-                                          MyBase.DialogResult = result
-                                          closeNow = False
-                                      End Sub
-                wait.Start()
+                BeginInvoke(New MethodInvoker(AddressOf CloseWhenHandled))
                 Return
             End If
             MyBase.OnFormClosing(e)
+        End Sub
+        Private pendingResult As DialogResult
+        ''' <summary>Closes once the handlers, and any message box they show, are done.</summary>
+        Private Sub CloseWhenHandled()
+            Dim forms = Application.OpenForms.Cast(Of Form).ToList()
+            If forms.Skip(forms.IndexOf(Me) + 1).Any(Function(f) f.Modal AndAlso f.Visible) Then
+                BeginInvoke(New MethodInvoker(AddressOf CloseWhenHandled))
+                Return
+            End If
+            If refused OrElse IsDisposed Then Return
+            closeNow = True
+            MyBase.DialogResult = pendingResult
+            closeNow = False
         End Sub
         Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
             If DialogResult = DialogResult.OK Then SaveDialogOptions()

@@ -15,11 +15,11 @@ Namespace slBaseGrid
 
     Public Class frmBaseGrid
         Inherits slBase.frmBaseDlg
-        Protected Friend WithEvents szDialog As New C1.Win.C1Sizer.C1Sizer With {.Dock = DockStyle.Fill}
-        Protected Friend WithEvents gbResult As New GroupBox With {.Text = "Résultats", .Location = New Point(11, 40), .Size = New Size(600, 300)}
-        Protected Friend WithEvents fgResult As New C1FlexGrid With {.Dock = DockStyle.Fill, .AllowEditing = False, .SelectionMode = SelectionModeEnum.Row}
-        Protected Friend WithEvents btClose As New Button With {.Text = "&Fermer", .DialogResult = DialogResult.Cancel}
-        Protected Friend WithEvents btPrint As New Button With {.Text = "&Imprimer"}
+        Protected Friend WithEvents szDialog As New C1.Win.C1Sizer.C1Sizer With {.Name = "szDialog", .Dock = DockStyle.Fill}
+        Protected Friend WithEvents gbResult As New GroupBox With {.Name = "gbResult", .Text = "Résultats", .Location = New Point(11, 40), .Size = New Size(600, 300)}
+        Protected Friend WithEvents fgResult As New C1FlexGrid With {.Name = "fgResult", .Dock = DockStyle.Fill, .AllowEditing = False, .SelectionMode = SelectionModeEnum.Row}
+        Protected Friend WithEvents btClose As New Button With {.Name = "btClose", .Text = "&Fermer", .DialogResult = DialogResult.Cancel}
+        Protected Friend WithEvents btPrint As New Button With {.Name = "btPrint", .Text = "&Imprimer"}
         Protected Friend WithEvents C1StatusBar1 As New C1.Win.C1Ribbon.C1StatusBar
         Protected cp As New cPrintHelper
         Protected headerTable As RenderTable
@@ -159,9 +159,9 @@ Namespace slBaseGrid
 
     Public Class frmBaseRech
         Inherits frmBaseGrid
-        Protected Friend WithEvents elemSel As New Button With {.Text = "Magasins : (aucun)", .TextAlign = ContentAlignment.MiddleLeft}
-        Protected Friend WithEvents btSearch As New Button With {.Text = "&Rechercher"}
-        Protected Friend WithEvents lblNoResult As New Label With {.Text = "Aucun résultat", .ForeColor = Color.Red, .Visible = False}
+        Protected Friend WithEvents elemSel As New Button With {.Name = "elemSel", .Text = "Magasins : (aucun)", .TextAlign = ContentAlignment.MiddleLeft}
+        Protected Friend WithEvents btSearch As New Button With {.Name = "btSearch", .Text = "&Rechercher"}
+        Protected Friend WithEvents lblNoResult As New Label With {.Name = "lblNoResult", .Text = "Aucun résultat", .ForeColor = Color.Red, .Visible = False}
 
         Public Sub New()
             szDialog.Controls.AddRange(New Control() {elemSel, btSearch, lblNoResult})

@@ -7,9 +7,9 @@ Namespace slStock
     Public Class frmArticleRecherche
         Inherits slBase.frmBaseDlg
         Protected Friend WithEvents stBarMenu As New C1.Win.C1Ribbon.C1StatusBar
-        Protected Friend WithEvents fgResult As New C1FlexGrid With {.Dock = DockStyle.Fill, .AllowEditing = False, .SelectionMode = SelectionModeEnum.Row}
+        Protected Friend WithEvents fgResult As New C1FlexGrid With {.Name = "fgResult", .Dock = DockStyle.Fill, .AllowEditing = False, .SelectionMode = SelectionModeEnum.Row}
         Protected Friend WithEvents tbSearch As New TextBox With {.Name = "tbSearch", .Location = New Point(60, 8), .Width = 250}
-        Protected Friend WithEvents btSearch As New Button With {.Text = "&Rechercher", .Location = New Point(320, 6), .Width = 90}
+        Protected Friend WithEvents btSearch As New Button With {.Name = "btSearch", .Text = "&Rechercher", .Location = New Point(320, 6), .Width = 90}
 
         Public Sub New()
             Text = "Consultation détaillée des stocks"
