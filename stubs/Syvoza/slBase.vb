@@ -46,19 +46,17 @@ Namespace slBase
                 pendingResult = MyBase.DialogResult
                 refused = False
                 e.Cancel = True
-                BeginInvoke(New MethodInvoker(AddressOf CloseWhenHandled))
+                AddHandler Application.Idle, AddressOf CloseWhenHandled
                 Return
             End If
             MyBase.OnFormClosing(e)
         End Sub
         Private pendingResult As DialogResult
         ''' <summary>Closes once the handlers, and any message box they show, are done.</summary>
-        Private Sub CloseWhenHandled()
+        Private Sub CloseWhenHandled(sender As Object, e As EventArgs)
             Dim forms = Application.OpenForms.Cast(Of Form).ToList()
-            If forms.Skip(forms.IndexOf(Me) + 1).Any(Function(f) f.Modal AndAlso f.Visible) Then
-                BeginInvoke(New MethodInvoker(AddressOf CloseWhenHandled))
-                Return
-            End If
+            If forms.Skip(forms.IndexOf(Me) + 1).Any(Function(f) f.Modal AndAlso f.Visible) Then Return
+            RemoveHandler Application.Idle, AddressOf CloseWhenHandled
             If refused OrElse IsDisposed Then Return
             closeNow = True
             MyBase.DialogResult = pendingResult
