@@ -2,7 +2,7 @@
 # Starts PostgreSQL, creates the role and the database when missing, and loads the schema. Idempotent.
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
-pg_ctlcluster 15 main start 2>/dev/null || true
+pg_ctlcluster 15 main start >/dev/null 2>&1 || true
 until su postgres -c "pg_isready -q"; do sleep 1; done
 su postgres -c "psql -tAc \"SELECT 1 FROM pg_roles WHERE rolname='selrafen'\"" | grep -q 1 ||
   su postgres -c "psql -qc \"CREATE ROLE selrafen LOGIN PASSWORD 'selrafen'\""

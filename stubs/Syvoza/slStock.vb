@@ -6,7 +6,7 @@ Namespace slStock
     ''' <summary>The models in stock whose name holds the searched text: one row per model.</summary>
     Public Class frmArticleRecherche
         Inherits slBase.frmBaseDlg
-        Protected Friend WithEvents stBarMenu As New C1.Win.C1Ribbon.C1StatusBar
+        Protected Friend WithEvents stBarMenu As New C1.Win.C1Ribbon.C1StatusBar With {.Name = "stBarMenu"}
         Protected Friend WithEvents fgResult As New C1FlexGrid With {.Name = "fgResult", .Dock = DockStyle.Fill, .AllowEditing = False, .SelectionMode = SelectionModeEnum.Row}
         Protected Friend WithEvents tbSearch As New TextBox With {.Name = "tbSearch", .Location = New Point(60, 8), .Width = 250}
         Protected Friend WithEvents btSearch As New Button With {.Name = "btSearch", .Text = "&Rechercher", .Location = New Point(320, 6), .Width = 90}
