@@ -265,16 +265,21 @@ Namespace C1.C1Report
 
         Private Sub DrawPicture(gfx As XGraphics, f As Field, box As XRect)
             If f.Picture Is Nothing Then Return
-            Dim img As XImage
+            Dim source As Image
             If TypeOf f.Picture Is Image Then
-                Dim ms As New System.IO.MemoryStream()
-                DirectCast(f.Picture, Image).Save(ms, Imaging.ImageFormat.Png)
-                img = XImage.FromStream(ms)
+                source = DirectCast(f.Picture, Image)
             ElseIf CStr(f.Picture) <> "" AndAlso System.IO.File.Exists(CStr(f.Picture)) Then
-                img = XImage.FromFile(CStr(f.Picture))
+                source = Image.FromFile(CStr(f.Picture))
             Else
                 Return
             End If
+            ' PDFsharp reads 32-bit pictures whatever the file's own format (palette PNGs are refused).
+            Dim ms As New System.IO.MemoryStream()
+            Using bmp As New Bitmap(source.Width, source.Height, Imaging.PixelFormat.Format32bppArgb), g = Graphics.FromImage(bmp)
+                g.DrawImage(source, 0, 0, source.Width, source.Height)
+                bmp.Save(ms, Imaging.ImageFormat.Png)
+            End Using
+            Dim img = XImage.FromStream(ms)
             Dim w = box.Width, h = box.Height
             If f.PictureScale = PictureScaleEnum.Scale Then
                 Dim ratio = Math.Min(box.Width / img.PointWidth, box.Height / img.PointHeight)

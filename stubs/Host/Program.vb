@@ -52,7 +52,7 @@ Public Class Program
     End Sub
 
     Public Function MainForm() As Form
-        Dim f As New Form With {.Text = "Gestion des magasins", .ClientSize = New Size(900, 200)}
+        Dim f As New Form With {.Text = "Gestion des magasins", .ClientSize = New Size(900, 260)}
         Dim tabs As New TabControl With {.Dock = DockStyle.Fill, .ImageList = New ImageList With {.ImageSize = New Size(16, 16)}}
         Dim tips As New ToolTip
         For Each m In MenuItems()
@@ -69,7 +69,7 @@ Public Class Program
             Dim groups = page.Controls(0)
             Dim grp = groups.Controls.Cast(Of Control).FirstOrDefault(Function(g) g.Text = m.group)
             If grp Is Nothing Then
-                grp = New GroupBox With {.Text = m.group, .AutoSize = True}
+                grp = New GroupBox With {.Text = m.group, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
                 grp.Controls.Add(New FlowLayoutPanel With {.AutoSize = True, .Location = New Point(3, 16), .WrapContents = False})
                 groups.Controls.Add(grp)
             End If

@@ -6,13 +6,13 @@ Public Class BookTests
     <SetUp> Public Sub Models()
         If IO.Directory.Exists(dataDir) Then IO.Directory.Delete(dataDir, True)
         Using bmp As New Drawing.Bitmap(40, 60)
-            bmp.Save(IO.Path.Combine(Application.StartupPath, "veste.png"), Drawing.Imaging.ImageFormat.Png)
+            bmp.Save(IO.Path.Combine(Application.StartupPath, "veste.gif"), Drawing.Imaging.ImageFormat.Gif)
         End Using
         Db.Exec("INSERT INTO fournmags (raison_sociale, type) VALUES ('Textiles SA', 1), ('Lyon', 2)")
         Db.Exec("INSERT INTO categories (nom) VALUES ('Manteaux'), ('Mailles')")
         Db.Exec("INSERT INTO critere (nom) VALUES ('Hiver'), ('Laine')")
         Db.Exec("INSERT INTO couleurs (nom) VALUES ('Rouge'), ('Noir'), ('Gris')")
-        Db.Exec("INSERT INTO models (nom, idfourn, idcateg, obs, image, prixvente) VALUES ('Veste', 1, 1, 'Doublée', 'veste.png', 120), " &
+        Db.Exec("INSERT INTO models (nom, idfourn, idcateg, obs, image, prixvente) VALUES ('Veste', 1, 1, 'Doublée', 'veste.gif', 120), " &
                 "('Pull', 1, 2, 'Col roulé', NULL, 45), ('Gants', 1, 2, '', NULL, 15)")
         Db.Exec("INSERT INTO mod_crits VALUES (1, 1), (1, 2), (2, 2)")
         Db.Exec("INSERT INTO articles (id, idmod, idcoul) VALUES (11, 1, 1), (12, 1, 2), (21, 2, 3), (31, 3, 2), (32, 3, 3)")
@@ -31,8 +31,10 @@ Public Class BookTests
                                                   f.DialogResult = DialogResult.Cancel
                                               End Sub)
     End Sub
-    Private Function PdfText(name As String) As String
-        Dim p = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & IO.Path.Combine(dataDir, name & ".pdf") & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = System.Text.Encoding.UTF8})
+    ''' <summary>What a poppler tool prints of the book.</summary>
+    Private Function PdfText(name As String, Optional tool As String = "pdftotext", Optional args As String = "-layout {0} -") As String
+        Dim pdf = IO.Path.Combine(dataDir, name & ".pdf")
+        Dim p = Process.Start(New ProcessStartInfo(tool, String.Format(args, """" & pdf & """")) With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = System.Text.Encoding.UTF8})
         Dim output = p.StandardOutput.ReadToEnd()
         p.WaitForExit()
         Return output
@@ -50,6 +52,8 @@ Public Class BookTests
             Assert.That(text, Does.Contain(expected))
         Next
         Assert.That(text.IndexOf("Veste"), [Is].GreaterThan(text.IndexOf("Pull")))
+        ' one picture, a palette GIF: the models without one print none
+        Assert.That(PdfText("hiver", "pdfimages", "-list {0}").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length, [Is].EqualTo(3))
     End Sub
 
     <Test> Public Sub ExistingNameIsAskedAgainAndHiddenColumnsStayOut()
