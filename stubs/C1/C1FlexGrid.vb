@@ -177,7 +177,8 @@ Namespace C1.Win.C1FlexGrid
                 Return grid.RowTemplate.Height
             End Get
             Set(value As Integer)
-                grid.RowTemplate.Height = value
+                ' Mono's grid draws no text in a row lower than the font and the cell's padding.
+                grid.RowTemplate.Height = Math.Max(value, grid.Font.Height + 6)
             End Set
         End Property
         Public Function Add() As Row

@@ -115,12 +115,25 @@ Namespace slBaseGrid
             If e.RowIndex >= 0 AndAlso e.RowIndex + 1 <> totalRow Then ZoomGrid(fgResult.Rows(e.RowIndex + 1))
         End Sub
 
+        ''' <summary>The preview of the printed pages: A4 at 100 dpi, drawn as a printer would draw them.</summary>
         Private Sub btPrint_Click(sender As Object, e As EventArgs) Handles btPrint.Click
             PrepareHeaders()
-            Using doc As New PrintDocument(), dlg As New PrintPreviewDialog With {.Document = doc, .Width = 800, .Height = 600}
-                printRow = 1
-                AddHandler doc.PrintPage, AddressOf PrintPage
-                dlg.ShowDialog(Me)
+            printRow = 1
+            Using f As New Form With {.Text = "Aperçu avant impression", .Size = New Size(880, 700), .StartPosition = FormStartPosition.CenterScreen}
+                Dim pages As New FlowLayoutPanel With {.Name = "pages", .Dock = DockStyle.Fill, .AutoScroll = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False}
+                Dim more = True
+                While more
+                    Dim bmp As New Bitmap(827, 1169)
+                    Using g = Graphics.FromImage(bmp)
+                        g.Clear(Color.White)
+                        Dim page As New PrintPageEventArgs(g, New Rectangle(60, 60, 707, 1049), New Rectangle(0, 0, 827, 1169), Nothing)
+                        PrintPage(Me, page)
+                        more = page.HasMorePages
+                    End Using
+                    pages.Controls.Add(New PictureBox With {.Image = bmp, .Size = bmp.Size, .BorderStyle = BorderStyle.FixedSingle})
+                End While
+                f.Controls.Add(pages)
+                f.ShowDialog(Me)
             End Using
         End Sub
 
