@@ -132,7 +132,10 @@ Namespace slBaseGrid
                     End Using
                     pages.Controls.Add(New PictureBox With {.Image = bmp, .Size = bmp.Size, .BorderStyle = BorderStyle.FixedSingle})
                 End While
+                Dim close As New Button With {.Text = "&Fermer", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.Cancel}
                 f.Controls.Add(pages)
+                f.Controls.Add(close)
+                f.CancelButton = close
                 f.ShowDialog(Me)
             End Using
         End Sub

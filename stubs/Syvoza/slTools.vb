@@ -129,7 +129,7 @@ Namespace slTools
         Public Enum RepertoirInitial
             Current
         End Enum
-        Private ReadOnly tb As New TextBox With {.Name = "tbFile", .Anchor = AnchorStyles.Left Or AnchorStyles.Right Or AnchorStyles.Top}
+        Private ReadOnly tb As New TextBox With {.Name = "tbFile", .Dock = DockStyle.Fill}
         Private ReadOnly bt As New Button With {.Text = "...", .Dock = DockStyle.Right, .Width = 30}
         Public Property FileSelectionType As TypeRecherche
         Public Property Filter As FilterType
@@ -140,7 +140,6 @@ Namespace slTools
         Public Property LongDesc As String
 
         Public Sub New()
-            tb.Width = 300
             Controls.Add(tb)
             Controls.Add(bt)
             AddHandler bt.Click, Sub()
@@ -149,7 +148,6 @@ Namespace slTools
                                          If ofd.ShowDialog() = DialogResult.OK Then tb.Text = ofd.FileName
                                      End Using
                                  End Sub
-            AddHandler Resize, Sub() tb.Width = Width - bt.Width - 4
         End Sub
         Public Property FileName As String
             Get
