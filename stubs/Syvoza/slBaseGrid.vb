@@ -23,6 +23,7 @@ Namespace slBaseGrid
         Protected Friend WithEvents C1StatusBar1 As New C1.Win.C1Ribbon.C1StatusBar
         Protected cp As New cPrintHelper
         Protected headerTable As RenderTable
+        Private ReadOnly lblCount As New ToolStripStatusLabel
         Public Property AutoSearch As Boolean
         Private colDescs As New List(Of cGridColDesc)
         Private ReadOnly averages As New List(Of Integer())
@@ -34,6 +35,7 @@ Namespace slBaseGrid
             szDialog.Controls.AddRange(New Control() {gbResult, btClose, btPrint})
             Controls.Add(szDialog)
             Controls.Add(C1StatusBar1)
+            DirectCast(C1StatusBar1, StatusStrip).Items.Add(lblCount)
             CancelButton = btClose
         End Sub
 
@@ -79,7 +81,7 @@ Namespace slBaseGrid
             totalRow = -1
             Dim n = FillGrid()
             If n > 0 AndAlso colDescs.Any(Function(c) c.option = 2) Then AddTotals()
-            C1StatusBar1.Text = n & " ligne(s)"
+            lblCount.Text = n & " ligne(s)"
             Return n
         End Function
 
