@@ -6,6 +6,8 @@ Public Class ImportTests
     <SetUp> Public Sub Articles()
         Db.Exec("INSERT INTO articles (id, idmod, idcoul) VALUES (101, 1, 1), (102, 1, 2)")
         file = IO.Path.GetTempFileName()
+        ' "Pointe" starts as the dialog's default, whatever an earlier run left.
+        Syvoza.slBase.defs.gDialogOptMgr.FileName = IO.Path.Combine(IO.Path.GetTempPath(), "selrafen-options-" & Guid.NewGuid().ToString() & ".xml")
     End Sub
 
     ''' <summary>The dialog gets the file, the date, the discount when shown, "Pointe" and observations, then OK or Cancel.</summary>
