@@ -29,7 +29,9 @@ Public Class frmSalaires
             db.SubmitChanges()
 
             ' Rows are anonymous projections, so the unbound "salaire" column reaches the entities
-            ' only through CellEndEdit.
+            ' only through CellEndEdit. Back to the first row first: Mono's grid would keep the old
+            ' list's position, past the end of a shorter new list.
+            Me.VendeurBindingSource.Position = 0
             Me.VendeurBindingSource.DataSource = From v In db.Vendeurs Where v.actif = True And v.idMag = CInt(Me.cbMag.SelectedValue) Order By v.prenom, v.nom Select id = v.id, prenom = v.prenom, nom = v.nom, salaireJ = v.salaireJ
         End If
     End Sub

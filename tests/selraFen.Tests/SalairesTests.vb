@@ -15,18 +15,20 @@ Public Class SalairesTests
 
     <Test> Public Sub WagesAreSavedOnShopChangeAndOnValider()
         Db.Exec("INSERT INTO fournmags (raison_sociale, type) VALUES ('Lyon', 2), ('Nice', 2), ('Fournisseur', 1)")
-        Db.Exec("INSERT INTO vendeurs (nom, prenom, actif, idmag) VALUES ('Martin', 'Léa', true, 1), ('Roux', 'Paul', true, 2), ('Vieux', 'Jean', false, 1)")
+        Db.Exec("INSERT INTO vendeurs (nom, prenom, actif, idmag) VALUES ('Martin', 'Léa', true, 1), ('Roux', 'Paul', true, 2), ('Vieux', 'Jean', false, 1), ('Blanc', 'Zoé', true, 1)")
         Dim shops As List(Of String) = Nothing
         Ui.Answer(Of frmSalaires)(Sub(f)
                                       Dim cb = Ui.Find(Of ComboBox)(f, "cbMag")
                                       shops = cb.Items.Cast(Of Object).Select(Function(o) cb.GetItemText(o)).ToList()
                                       cb.SelectedIndex = 0
                                       Dim grid = Ui.Find(Of DataGridView)(f, "VendeurGridView")
-                                      Assert.That(grid.Rows.Count, [Is].EqualTo(1))
+                                      Assert.That(grid.Rows.Count, [Is].EqualTo(2))
                                       TypeCell(grid, 0, "salaire", "95")
+                                      ' The current row is past the next shop's sellers, as after Enter in the cell.
+                                      grid.CurrentCell = grid.Rows(1).Cells("salaire")
                                       cb.SelectedIndex = 1
-                                      Dim w = Db.Rows("SELECT salairej FROM vendeurs WHERE id = 1")
                                       Assert.That(Wage(1), [Is].EqualTo(95D))
+                                      Assert.That(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("prenom").Value), [Is].EqualTo({"Paul"}))
                                       TypeCell(grid, 0, "salaire", "80")
                                       Ui.Find(Of Button)(f, "btOk").PerformClick()
                                   End Sub)
