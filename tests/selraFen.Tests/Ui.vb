@@ -15,6 +15,7 @@ Public Class Ui
         handled.Clear()
         Messages.Clear()
         Unexpected.Clear()
+        unexpectedSince = Date.MaxValue
         If timer IsNot Nothing Then timer.Dispose()
         timer = New Timer With {.Interval = 50}
         AddHandler timer.Tick, AddressOf Tick
