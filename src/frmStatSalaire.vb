@@ -101,10 +101,11 @@ Public Class frmStatSalaire
                 r.Item(colDef.Salaires) = salaire
 
                 Dim rr = (From rrr In q Where rrr.magId = idMag).FirstOrDefault
-                ' A shop with no sales row in the range keeps empty sales and ratio cells.
+                ' A shop with no sales row in the range keeps empty sales and ratio cells; sales that
+                ' sum to zero leave the ratio empty, as for the head office.
                 If rr IsNot Nothing Then
                     r.Item(colDef.CA) = rr.ca
-                    r.Item(colDef.Ratio) = CDbl(r.Item(colDef.Salaires)) / CDbl(r.Item(colDef.CA))
+                    If rr.ca <> 0 Then r.Item(colDef.Ratio) = CDbl(r.Item(colDef.Salaires)) / CDbl(r.Item(colDef.CA))
                 End If
                 ' The same shop selected twice would make Add throw.
                 magSalaireInfo.Add(idMag, salaireVendeurs)
@@ -130,10 +131,10 @@ Public Class frmStatSalaire
             Dim dFinInterne As Date
             Dim bilanNbr As Integer
             For Each s In selraFen.ES_Salaires
-                ' Clamps each employee's stay to the selected months, so only days within both
-                ' ranges count.
+                ' Clamps each employee's stay to the selected months, so only months within both
+                ' ranges count; a stay starts on the first day of its entry month.
                 If s.dateEntree > dDebut Then
-                    dDebutInterne = s.dateEntree
+                    dDebutInterne = Syvoza.slTools.cTools.FirstDayOfMonth(s.dateEntree)
                 Else
                     dDebutInterne = dDebut
                 End If
@@ -143,9 +144,9 @@ Public Class frmStatSalaire
                     dFinInterne = s.dateSortie
                 End If
                 bilanNbr = 0
-                ' Steps one month at a time from the clamped start and adds a month's days only
-                ' when the stepped date exactly equals a stored month key. For example, Jan 1 to
-                ' Mar 31 looks up Jan 1, Feb 1 and Mar 1.
+                ' Steps one month at a time from the clamped start and adds a month's days when
+                ' the stepped date equals a stored month key. For example, Jan 15 to Mar 31 looks
+                ' up Jan 1, Feb 1 and Mar 1.
                 While dDebutInterne <= dFinInterne
                     If siegeBilan.ContainsKey(dDebutInterne) Then
                         bilanNbr += siegeBilan(dDebutInterne)
