@@ -132,6 +132,7 @@ Partial Public Class cAnalyse
             SyvozaMessage.Show("Erreur dans l'analyse:", ex.ToString, "Erreur", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             wait.Hide()
+            wait.Dispose()
         End Try
     End Sub
 

@@ -84,8 +84,9 @@ Public Class cHitParade
             Catch ex As Exception
                 SyvozaMessage.Show("Erreur dans l'analyse:", ex.ToString(), "Erreur", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
-                ' Hides the status even when an error stops the analysis.
+                ' Hides and releases the status even when an error stops the analysis.
                 myStatus.Hide()
+                myStatus.Dispose()
             End Try
         End If
     End Sub

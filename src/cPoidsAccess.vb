@@ -82,6 +82,7 @@ Public Class cPoidsAccess
                 SyvozaMessage.Show("Erreur dans l'analyse:", ex.ToString(), "Erreur", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
                 myStatus.Hide()
+                myStatus.Dispose()
             End Try
         End If
     End Sub
