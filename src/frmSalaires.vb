@@ -43,7 +43,7 @@ Public Class frmSalaires
             Dim vend As Vendeur = db.Vendeurs.First(Function(v) v.id = iw)
             vend.salaireJ = salaire
         Catch ex As Exception
-
+            Syvoza.slTools.SyvozaMessage.Show("Salaire non enregistré:", ex.Message, "Erreur", Syvoza.slTools.SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
