@@ -84,6 +84,7 @@ Public Class frmArticleRechercheBook
 
         Try
             frm.Show("Préparation du rapport ...")
+            If report IsNot Nothing Then report.Dispose()
             report = New C1Report
             report.ReportName = bName
 

@@ -127,6 +127,7 @@ Namespace C1.C1Report
     End Class
 
     Public Class C1Report
+        Inherits System.ComponentModel.Component
         Public Property ReportName As String
         Public Property Font As Font = New Font("Tahoma", 9)
         Public ReadOnly Property Layout As New Layout
