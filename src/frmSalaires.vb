@@ -39,9 +39,14 @@ Public Class frmSalaires
     Private Sub VendeurGridView_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles VendeurGridView.CellEndEdit
         Try
             Dim iw As Integer = Me.VendeurGridView("id", e.RowIndex).Value
-            Dim salaire As Double = Me.VendeurGridView("salaire", e.RowIndex).Value
             Dim vend As Vendeur = db.Vendeurs.First(Function(v) v.id = iw)
-            vend.salaireJ = salaire
+            ' An empty cell, left untouched or cleared, keeps the current wage.
+            If Convert.ToString(Me.VendeurGridView("salaire", e.RowIndex).Value) = "" Then
+                vend.salaireJ = Me.VendeurGridView("salaireJ", e.RowIndex).Value
+            Else
+                Dim salaire As Double = Me.VendeurGridView("salaire", e.RowIndex).Value
+                vend.salaireJ = salaire
+            End If
         Catch ex As Exception
             Syvoza.slTools.SyvozaMessage.Show("Salaire non enregistré:", ex.Message, "Erreur", Syvoza.slTools.SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
