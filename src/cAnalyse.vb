@@ -22,7 +22,7 @@ Partial Public Class cAnalyse
     Private Shared startRowVendeurs As Integer = 62
     Private Shared maxRowsVendeur As Integer = 20
 
-#Region " Monkey Functions "
+#Region " Produits d'entretien "
 
     Public Shared Sub Entretient()
         Dim strLst As String = ""
@@ -162,11 +162,11 @@ Partial Public Class cAnalyse
 
     Private Shared Sub UpdateCA()
         Dim mySheet As XLSheet
-        Dim Nbis, Nm1bis, ObjCaN As Double
+        Dim caReelN, objectif, caReelNMoins1 As Double
         Dim idMagasin As Integer
         Using c As New selraFenDataClassesDataContext(defs.gDBConfigMgr.cxString)
             'récupération des objectifs
-            Dim q = From a In c.Objectif _
+            Dim qObjectif = From a In c.Objectif _
                 Where a.date >= cTools.FirstDayOfMonth(cfg.StartDateN) And a.date < cTools.LastDayOfMonth(cfg.StartDateN).AddDays(1) _
                 Group By a.idMag Into tot = Sum(a.montant)
 
@@ -184,41 +184,38 @@ Partial Public Class cAnalyse
                 Windows.Forms.Application.DoEvents()
                 mySheet = myBook.Sheets.Item(i)
                 idMagasin = dvMag.Item(i).Item("id")
-                ' q and the other queries are IQueryable, so each FirstOrDefault sends its own
-                ' database query. That means three round trips per shop.
-                Dim Data = q.FirstOrDefault(Function(a) a.idMag = idMagasin)
+                ' qObjectif and the other queries are IQueryable, so each FirstOrDefault sends its
+                ' own database query. That means three round trips per shop.
+                Dim Data = qObjectif.FirstOrDefault(Function(a) a.idMag = idMagasin)
                 If Data Is Nothing Then
-                    Nm1bis = 0
+                    objectif = 0
                 Else
-                    Nm1bis = Data.tot
+                    objectif = Data.tot
                 End If
                 Dim DataReelN = qReelN.FirstOrDefault(Function(a) a.idMag = idMagasin)
                 If DataReelN Is Nothing Then
-                    Nbis = 0
+                    caReelN = 0
                 Else
-                    Nbis = DataReelN.tot
+                    caReelN = DataReelN.tot
                 End If
                 Dim DataReelN_1 = qReelN_1.FirstOrDefault(Function(a) a.idMag = idMagasin)
                 If DataReelN_1 Is Nothing Then
-                    ' Names are crossed in this loop. Nm1bis holds the objective from q, and
-                    ' ObjCaN holds the real N-1 from qReelN_1. The column notes below follow the
-                    ' values, not the names.
-                    ObjCaN = 0
+                    caReelNMoins1 = 0
                 Else
-                    ObjCaN = DataReelN_1.tot
+                    caReelNMoins1 = DataReelN_1.tot
                 End If
                 mySheet(rowCA, 0).Value = CStr(dvMag.Item(i).Item("raison_sociale"))  'nom du magasin
-                mySheet(rowCA, 1).Value = ObjCaN          ' Réel N-1
-                mySheet(rowCA, 2).Value = Nm1bis          ' Objectif
-                mySheet(rowCA, 3).Value = Nbis            ' Réel N
+                mySheet(rowCA, 1).Value = caReelNMoins1   ' Réel N-1
+                mySheet(rowCA, 2).Value = objectif        ' Objectif
+                mySheet(rowCA, 3).Value = caReelN         ' Réel N
 
                 'calcul de l'écart 
-                mySheet(rowCA, 4).Value = Nm1bis - Nbis
+                mySheet(rowCA, 4).Value = objectif - caReelN
 
                 ' The achievement ratio is written only when the objective is non-zero. Otherwise
                 ' the template cell stays as it is.
-                If Nm1bis <> 0.0 Then
-                    mySheet(rowCA, 5).Value = Nbis / Nm1bis
+                If objectif <> 0.0 Then
+                    mySheet(rowCA, 5).Value = caReelN / objectif
                 End If
             Next
         End Using
@@ -227,8 +224,8 @@ Partial Public Class cAnalyse
     Private Shared Sub UpdateIndices()
         'création et initialisation des requètes en dehors de la boucle
         Dim mySheet As XLSheet
-        Dim ObjCaN, ObjCaNmoins1 As Double
-        Dim Iprev As Double
+        Dim caN, caNMoins1, caTotalNMoins1 As Double
+        Dim indiceMagasin As Double
         Using c As New selraFenDataClassesDataContext(defs.gDBConfigMgr.cxString)
             'récupération des réèls N
             Dim qReelN = From a In c.StatMags _
@@ -247,11 +244,10 @@ Partial Public Class cAnalyse
                 If chaineMagList.Contains(Item.idMag) Then caTotalN += Item.tot
             Next
             For Each Item In qReelN_1
-                If chaineMagList.Contains(Item.idMag) Then ObjCaN += Item.tot
+                If chaineMagList.Contains(Item.idMag) Then caTotalNMoins1 += Item.tot
             Next
-            ' ObjCaN holds the chain's N-1 total here, then is reused below for each shop's N
-            ' total. caTotalN must stay set because UpdateProductivite reads it later.
-            Dim ObjObjectif As Double = GetRatio(caTotalN, ObjCaN)
+            ' caTotalN must stay set because UpdateProductivite reads it later.
+            Dim indiceChaine As Double = GetRatio(caTotalN, caTotalNMoins1)
             Dim idMagasin As Integer
 
 
@@ -262,33 +258,33 @@ Partial Public Class cAnalyse
                 idMagasin = dvMag.Item(i).Item("id")
                 Dim Data = qReelN.FirstOrDefault(Function(a) a.idMag = idMagasin)
                 If Data Is Nothing Then
-                    ObjCaN = 0
+                    caN = 0
                 Else
-                    ObjCaN = Data.tot
+                    caN = Data.tot
                 End If
                 Data = qReelN_1.FirstOrDefault(Function(a) a.idMag = idMagasin)
                 If Data Is Nothing Then
-                    ObjCaNmoins1 = 0
+                    caNMoins1 = 0
                 Else
-                    ObjCaNmoins1 = Data.tot
+                    caNMoins1 = Data.tot
                 End If
-                Iprev = GetRatio(ObjCaN, ObjCaNmoins1)
-                mySheet(rowIndice, 0).Value = ObjObjectif
-                mySheet(rowIndice, 1).Value = Iprev
-                mySheet(rowIndice, 2).Value = Iprev - ObjObjectif
+                indiceMagasin = GetRatio(caN, caNMoins1)
+                mySheet(rowIndice, 0).Value = indiceChaine
+                mySheet(rowIndice, 1).Value = indiceMagasin
+                mySheet(rowIndice, 2).Value = indiceMagasin - indiceChaine
             Next
         End Using
     End Sub
 
     ''' <summary>
-    ''' Growth index: 0 when either side is zero, otherwise caN / reference - 1. Example: 110000
+    ''' Growth index: 0 when either side is zero, otherwise caN / caNMoins1 - 1. Example: 110000
     ''' against 100000 gives 0.1.
     ''' </summary>
-    Private Shared Function GetRatio(ByVal caN As Double, ByVal ObjCaNmoins1 As Double) As Double
-        If caN * ObjCaNmoins1 = 0 Then
+    Private Shared Function GetRatio(ByVal caN As Double, ByVal caNMoins1 As Double) As Double
+        If caN * caNMoins1 = 0 Then
             Return 0
         Else
-            Return (caN / ObjCaNmoins1) - 1
+            Return (caN / caNMoins1) - 1
         End If
     End Function
 
@@ -296,7 +292,7 @@ Partial Public Class cAnalyse
         'création et initialisation des requètes en dehors de la boucle
 
         Dim mySheet As XLSheet
-        Dim MontantVente As Decimal
+        Dim qttAccessoires As Decimal
         Using c As New selraFenDataClassesDataContext(defs.gDBConfigMgr.cxString)
 
             'RECUPERATION DU RECAP JOUR PAR JOUR POUR LA PERIODE UTILISEE POUR L'ANALYSE
@@ -328,26 +324,25 @@ Partial Public Class cAnalyse
                 If DataN Is Nothing OrElse DataN.nbrVt = 0 Then
                     mySheet(rowPerf, 0).Value = 0
                     mySheet(rowPerf, 2).Value = 0
-                    MontantVente = 0
+                    qttAccessoires = 0
                 Else
                     mySheet(rowPerf, 0).Value = DataN.tot / DataN.nbrVt
                     mySheet(rowPerf, 2).Value = DataN.pcs / DataN.nbrVt
 
-                    Dim MontantVenteAccessoire = From a In qQttAccessoires Where a.idMag = idMag
+                    Dim ventesAccessoires = From a In qQttAccessoires Where a.idMag = idMag
 
-                    If MontantVenteAccessoire IsNot Nothing AndAlso MontantVenteAccessoire.Count <> 0 Then
-                        Dim total As Integer = MontantVenteAccessoire.Count
-                        MontantVente = MontantVenteAccessoire.Sum(Function(a) a.qtt)
+                    If ventesAccessoires IsNot Nothing AndAlso ventesAccessoires.Count <> 0 Then
+                        qttAccessoires = ventesAccessoires.Sum(Function(a) a.qtt)
                         ' Sales per accessory slot. This is the number of sales divided by the
                         ' count of groups found in qQttAccessoires.
-                        mySheet(rowPerf, 5).Value = DataN.nbrVt / MontantVenteAccessoire.Count()
+                        mySheet(rowPerf, 5).Value = DataN.nbrVt / ventesAccessoires.Count()
                     Else
                         'pas de vente enregistrés pour ces produits
-                        MontantVente = 0
+                        qttAccessoires = 0
                     End If
                     ' Pieces per sale without accessories. Example: 300 pieces, 60 accessory units
                     ' and 100 sales give 2.4.
-                    mySheet(rowPerf, 3).Value = (DataN.pcs - MontantVente) / DataN.nbrVt
+                    mySheet(rowPerf, 3).Value = (DataN.pcs - qttAccessoires) / DataN.nbrVt
                 End If
 
                 If DataN Is Nothing OrElse DataN.pass = 0 Then
@@ -474,7 +469,7 @@ Partial Public Class cAnalyse
 
     Private Shared Sub UpdateAccessoires()
 
-        ' total des enochures accessoires
+        ' poids des accessoires dans le CA, de la chaîne et de chaque magasin
 
         Using dbContext As New selraFenDataClassesDataContext(defs.gDBConfigMgr.cxString)
             Dim mySheet As XLSheet
@@ -491,14 +486,14 @@ Partial Public Class cAnalyse
                             Group By a.idMag Into pv = Sum(a.prixVente * a.quantite)
 
 
-            Dim quartierKM As Double = 0
-            Dim tt As Double = 0
+            Dim caAccessoiresChaine As Double = 0
+            Dim caChaine As Double = 0
             For Each c In qtotCat
-                If chaineMagList.Contains(c.idMag) Then tt += c.pv
+                If chaineMagList.Contains(c.idMag) Then caChaine += c.pv
             Next
 
             For Each c In qtotStockAcc
-                If chaineMagList.Contains(c.idMag) Then quartierKM += c.pv
+                If chaineMagList.Contains(c.idMag) Then caAccessoiresChaine += c.pv
             Next
 
 
@@ -508,7 +503,7 @@ Partial Public Class cAnalyse
                 mySheet = myBook.Sheets.Item(i)
                 ' The chain accessory share is written only when the chain accessory CA is
                 ' non-zero.
-                If quartierKM <> 0 Then mySheet(rowAccessoires, 0).Value = quartierKM / tt
+                If caAccessoiresChaine <> 0 Then mySheet(rowAccessoires, 0).Value = caAccessoiresChaine / caChaine
                 Dim cc = qtotStockAcc.FirstOrDefault(Function(a) a.idMag = idMag)
                 If cc Is Nothing OrElse cc.pv = 0 Then
                     mySheet(rowAccessoires, 1).Value = 0
