@@ -31,10 +31,10 @@ Public Class cHitParade
 
     Public Shared Sub HitParade()
         chaineMagList.Clear()
-        If DirectCast(slCommun.defs.gMagSelector, slCommun.cBaseElemSel).SelectMultiElem("Magasins à analyser") Then
+        If slCommun.defs.gMagSelector.SelectMultiElem("Magasins à analyser") Then
             'récupérer la liste des id magasin à analyser
-            For i As Integer = 0 To DirectCast(slCommun.defs.gMagSelector, slCommun.cBaseElemSel).SelectedElemList.Count - 1
-                chaineMagList.Add(CInt(DirectCast(slCommun.defs.gMagSelector, slCommun.cBaseElemSel).SelectedElemList()(i)("id")))
+            For i As Integer = 0 To slCommun.defs.gMagSelector.SelectedElemList.Count - 1
+                chaineMagList.Add(CInt(slCommun.defs.gMagSelector.SelectedElemList()(i)("id")))
             Next
 
             'période d'analyse
@@ -93,14 +93,14 @@ Public Class cHitParade
 
     Private Shared Sub SetTitles()
         mySheet(1, 0).Value = String.Format("Analyse du {0} au {1}", startDate.ToShortDateString, endDate.ToShortDateString)
-        mySheet(2, 0).Value = "Magasins: " & DirectCast(slCommun.defs.gMagSelector, slCommun.cBaseElemSel).Title
+        mySheet(2, 0).Value = "Magasins: " & slCommun.defs.gMagSelector.Title
     End Sub
 
     Private Shared Sub UpdateCA()
         Using cx As New selraFenDataClassesDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' This query only runs when it is looped over below, so that loop must stay inside the
             ' Using block.
-            Dim tmp = From a In cx.StatMags _
+            Dim qCA = From a In cx.StatMags _
                         Join f In cx.FournMags _
                         On a.idmag Equals f.id _
                         Where a.date >= startDate _
@@ -111,7 +111,7 @@ Public Class cHitParade
                     Order By tot Descending
 
             'stat obj
-            Dim tmp2 As Dictionary(Of Integer, Double) = (From a In cx.Objectif _
+            Dim objectifs As Dictionary(Of Integer, Double) = (From a In cx.Objectif _
                 Where a.date >= startDate _
                         And a.date < endDate.AddDays(1) _
                         And chaineMagList.Contains(a.idMag) _
@@ -131,7 +131,7 @@ Public Class cHitParade
             While d2.DayOfWeek <> endDate.DayOfWeek
                 d2 = d2.AddDays(1)
             End While
-            Dim tmp3 As Dictionary(Of Integer, Double) = (From a In cx.StatMags _
+            Dim caNMoins1 As Dictionary(Of Integer, Double) = (From a In cx.StatMags _
                                                         Where a.date >= d1 _
                                                         And a.date < d2.AddDays(1) _
                                                         And chaineMagList.Contains(a.idmag) _
@@ -143,21 +143,21 @@ Public Class cHitParade
             'style de cellule pour les stat magasins
             Dim styCaMag As C1.C1Excel.XLStyle = mySheet(r + 1, 1).Style.Clone
             styCaMag.BackColor = Drawing.Color.Red
-            For Each rec In tmp
+            For Each rec In qCA
                 mySheet(r, 0).Value = rec.raison_sociale
                 mySheet(r, 1).Value = rec.tot
                 'objectif
-                If tmp2.ContainsKey(rec.idmag) Then
-                    mySheet(r, 3).Value = tmp2.Item(rec.idmag)
+                If objectifs.ContainsKey(rec.idmag) Then
+                    mySheet(r, 3).Value = objectifs.Item(rec.idmag)
                     'colorer la case si analyse < obj
-                    If Convert.ToDouble(rec.tot) < tmp2.Item(rec.idmag) Then
+                    If Convert.ToDouble(rec.tot) < objectifs.Item(rec.idmag) Then
                         mySheet(r, 1).Style = styCaMag
                     End If
                 End If
 
                 'N-1
-                If tmp3.ContainsKey(rec.idmag) Then
-                    mySheet(r, 2).Value = tmp3(rec.idmag)
+                If caNMoins1.ContainsKey(rec.idmag) Then
+                    mySheet(r, 2).Value = caNMoins1(rec.idmag)
                 End If
 
                 r += 1
@@ -170,7 +170,7 @@ Public Class cHitParade
         Using cx As New selraFenDataClassesDataContext(slConnect.defs.gDBConfigMgr.cxString)
 
             'par CA
-            Dim tmp = From a In cx.StatVendeurs _
+            Dim qParCA = From a In cx.StatVendeurs _
                         Join v In cx.Vendeurs _
                         On a.idVendeur Equals v.id _
                         Where a.idVendeur <> 0 _
@@ -182,14 +182,14 @@ Public Class cHitParade
                         Order By tot Descending
 
             r = rowCA
-            For Each rec In tmp.Take(5)
+            For Each rec In qParCA.Take(5)
                 mySheet(r, col2).Value = String.Concat(rec.prenom, " ", rec.nom)
                 mySheet(r, col2 + 1).Value = rec.tot
                 r += 1
             Next
 
             'par panier
-            Dim tmp2 = From a In cx.StatVendeurs _
+            Dim qParPanier = From a In cx.StatVendeurs _
                         Join v In cx.Vendeurs _
                         On a.idVendeur Equals v.id _
                         Where a.idVendeur <> 0 _
@@ -202,14 +202,14 @@ Public Class cHitParade
                         Order By totReel / nbrVtReel Descending
 
             r = rowPanier
-            For Each rec In tmp2.Take(5)
+            For Each rec In qParPanier.Take(5)
                 mySheet(r, col3).Value = String.Concat(rec.prenom, " ", rec.nom)
                 mySheet(r, col3 + 1).Value = rec.totReel / rec.nbrVtReel
                 r += 1
             Next
 
             'par indice de vente
-            Dim tmp3 = From a In cx.StatVendeurs _
+            Dim qParIndice = From a In cx.StatVendeurs _
                         Join v In cx.Vendeurs _
                         On a.idVendeur Equals v.id _
                         Where a.idVendeur <> 0 _
@@ -222,7 +222,7 @@ Public Class cHitParade
                         Order By pcsReel / nbrVtReel Descending
 
             r = rowIndice
-            For Each rec In tmp3
+            For Each rec In qParIndice
                 mySheet(r, col2).Value = String.Concat(rec.prenom, " ", rec.nom)
                 mySheet(r, col2 + 1).Value = rec.pcsReel / rec.nbrVtReel
                 ' Stops after five rows, from rowIndice to rowIndice + 4, like Take(5) in the
@@ -236,7 +236,7 @@ Public Class cHitParade
     Private Shared Sub Passages()
         Dim r As Integer = rowPassage
         Using cx As New selraFenDataClassesDataContext(slConnect.defs.gDBConfigMgr.cxString)
-            Dim tmp = From a In cx.StatMags _
+            Dim qPassages = From a In cx.StatMags _
                         Join f In cx.FournMags _
                         On a.idmag Equals f.id _
                         Where a.date >= startDate _
@@ -246,7 +246,7 @@ Public Class cHitParade
                     Where pass <> 0 _
                     Order By nbrVt / pass Descending
 
-            For Each rec In tmp.Take(5)
+            For Each rec In qPassages.Take(5)
                 mySheet(r, col3).Value = rec.raison_sociale
                 mySheet(r, col3 + 1).Value = rec.nbrVt / rec.pass
                 r += 1
