@@ -38,8 +38,8 @@ Public Class frmSalaires
 
     Private Sub VendeurGridView_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles VendeurGridView.CellEndEdit
         Try
-            Dim iw As Integer = Me.VendeurGridView("id", e.RowIndex).Value
-            Dim vend As Vendeur = db.Vendeurs.First(Function(v) v.id = iw)
+            Dim idVendeur As Integer = Me.VendeurGridView("id", e.RowIndex).Value
+            Dim vend As Vendeur = db.Vendeurs.First(Function(v) v.id = idVendeur)
             ' An empty cell, left untouched or cleared, keeps the current wage.
             If Convert.ToString(Me.VendeurGridView("salaire", e.RowIndex).Value) = "" Then
                 vend.salaireJ = Me.VendeurGridView("salaireJ", e.RowIndex).Value
