@@ -69,9 +69,9 @@ Public Class frmStatSalaire
             Dim dDebut As Date = Syvoza.slTools.cTools.FirstDayOfMonth(ucDates.StartDate)
             ' Wage days and sales use "< last day + 1" so that dated rows on the final day of the
             ' range are still included.
-            Dim q = From s In selraFen.StatMags Where s.date >= dDebut And s.date < dFin.AddDays(1) Group s By magId = s.idmag Into ca = Sum(s.totVente)
+            Dim qCA = From s In selraFen.StatMags Where s.date >= dDebut And s.date < dFin.AddDays(1) Group s By magId = s.idmag Into ca = Sum(s.totVente)
 
-            Dim q2 = From s In selraFen.StatVendeurs Join v In selraFen.Vendeurs _
+            Dim qJoursVendeurs = From s In selraFen.StatVendeurs Join v In selraFen.Vendeurs _
                     On s.idVendeur Equals v.id _
                     Where s.date >= dDebut And s.date < dFin.AddDays(1) _
                     Group By magId = s.idMag, v.prenom, v.nom, v.salaireJ Into nbrJour = Count()
@@ -85,8 +85,8 @@ Public Class frmStatSalaire
                 salaireVendeurs = New List(Of cVendeurSalaire)
                 salaire = 0.0
                 nbrJours = 0
-                ' q2 is deferred, so each shop re-runs it with its own shop filter.
-                For Each s In (From qq In q2 Where qq.magId = idMag)
+                ' qJoursVendeurs is deferred, so each shop re-runs it with its own shop filter.
+                For Each s In (From qq In qJoursVendeurs Where qq.magId = idMag)
                     salaireVendeurs.Add(New cVendeurSalaire With {.nom = s.nom, .prenom = s.prenom, .salaireJ = s.salaireJ, .nbrJours = s.nbrJour})
                     nbrJours += s.nbrJour
                     ' An employee without a daily wage still adds days worked but adds nothing to
@@ -100,12 +100,12 @@ Public Class frmStatSalaire
                 r.Item(colDef.nbrJours) = nbrJours
                 r.Item(colDef.Salaires) = salaire
 
-                Dim rr = (From rrr In q Where rrr.magId = idMag).FirstOrDefault
+                Dim caMag = (From x In qCA Where x.magId = idMag).FirstOrDefault
                 ' A shop with no sales row in the range keeps empty sales and ratio cells; sales that
                 ' sum to zero leave the ratio empty, as for the head office.
-                If rr IsNot Nothing Then
-                    r.Item(colDef.CA) = rr.ca
-                    If rr.ca <> 0 Then r.Item(colDef.Ratio) = CDbl(r.Item(colDef.Salaires)) / CDbl(r.Item(colDef.CA))
+                If caMag IsNot Nothing Then
+                    r.Item(colDef.CA) = caMag.ca
+                    If caMag.ca <> 0 Then r.Item(colDef.Ratio) = CDbl(r.Item(colDef.Salaires)) / CDbl(r.Item(colDef.CA))
                 End If
                 ' The same shop selected twice would make Add throw.
                 magSalaireInfo.Add(idMag, salaireVendeurs)
