@@ -160,7 +160,7 @@ Public Class frmDetail
                           Group sa By idMod = sa.a.idMod, idCoul = sa.a.idCoul Into g = Group
                          Select idMod, idCoul, sto = g.Sum(Function(x) x.st.quantite)).ToList
 
-                Dim l As New Generic.Dictionary(Of Double, Integer)
+                Dim pamList As New Generic.Dictionary(Of Double, Integer)
 
                 Using chg As New frmChangePAM
                     For Each ligne In lArts
@@ -172,18 +172,18 @@ Public Class frmDetail
                         ' the selected stores.
                         If stoLigne IsNot Nothing AndAlso stoLigne.sto <> 0 Then
                             If (lPAM.Where(Function(x) x.idMod = ligne.idMod And x.idCoul = ligne.idCoul).Count > 1) Then
-                                l.Clear()
+                                pamList.Clear()
                                 For Each pamLigne In lPAM.Where(Function(x) x.idMod = ligne.idMod And x.idCoul = ligne.idCoul)
                                     ' Keys are unique for one model/colour because lPAM is grouped
                                     ' by price. For example, stock rows at 45.50, 45.50, 45.50 and
                                     ' 47.00 give {45.5: 3, 47.0: 1}.
-                                    l.Add(CDbl(pamLigne.prixAchatMoy), pamLigne.cnt)
+                                    pamList.Add(CDbl(pamLigne.prixAchatMoy), pamLigne.cnt)
                                 Next
 
                                 ' Abort stops the whole scan and OK writes the chosen price. Any
                                 ' other result moves on to the next model/colour with nothing
                                 ' written.
-                                Select Case chg.ShowDialog(ligne.nomMod, ligne.nomCoul, CDbl(ligne.dernierPA), l)
+                                Select Case chg.ShowDialog(ligne.nomMod, ligne.nomCoul, CDbl(ligne.dernierPA), pamList)
                                     Case Windows.Forms.DialogResult.Abort
                                         Exit For
                                     Case Windows.Forms.DialogResult.OK
