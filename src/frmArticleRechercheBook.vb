@@ -205,7 +205,7 @@ Public Class frmArticleRechercheBook
 
                 rct.X = xLeft + imgSize + xLeft
                 rct.Y += labelHeight
-                rct.Width = 1200
+                rct.Width = colWidth
                 .Add("crit", "Critères:", rct).Font.Bold = True
                 rct.X += colWidth
                 rct.Width = pageWidth - rct.X
@@ -216,7 +216,7 @@ Public Class frmArticleRechercheBook
 
                 rct.X = xLeft + imgSize + xLeft
                 rct.Y += labelHeight
-                rct.Width = 1200
+                rct.Width = colWidth
                 .Add("coul", "Couleurs:", rct).Font.Bold = True
                 rct.X += colWidth
                 rct.Width = pageWidth - rct.X
@@ -229,7 +229,7 @@ Public Class frmArticleRechercheBook
 
                 rct.X = xLeft + imgSize + xLeft
                 rct.Y += labelHeight
-                rct.Width = 1200
+                rct.Width = colWidth
                 .Add("obs", "Obs.:", rct).Font.Bold = True
                 rct.X += colWidth
                 rct.Width = pageWidth - rct.X
