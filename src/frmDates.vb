@@ -4,8 +4,6 @@ Imports Syvoza.slBase
 
 Public Class frmDates
 
-    Private m_StartDateHitParade As Date
-
     Public Sub New()
 
         ' Cet appel est requis par le concepteur.
