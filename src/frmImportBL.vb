@@ -1,5 +1,5 @@
 ''' <summary>
-''' Boite de dialogue aui se lance lors de la réception des bons de l'espace client.
+''' Boite de dialogue qui se lance lors de la réception des bons de l'espace client.
 ''' </summary>
 Public Class frmImportBL
     Inherits Syvoza.slBase.frmBaseDlg
@@ -46,7 +46,7 @@ Public Class frmImportBL
     ''' </summary>
     Public Sub New(ByVal isClient As Boolean) ' si false le client est un magasin euro
         Me.New()
-        ' désactive l'application de la remise aux maagsin euro
+        ' désactive l'application de la remise aux magasins euro
         tbRemise.Visible = isClient
         lblRemise.Visible = isClient
     End Sub
