@@ -22,7 +22,6 @@ Public Class frmArticleRechercheBook
     Private Sub PrintBook()
         Dim bName As String = ""
         Dim pdfName As String = ""
-        Dim sep As New cStringSeparator(", ")
         Dim showFourn As Boolean
         Dim i As Integer
 
