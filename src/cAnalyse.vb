@@ -479,7 +479,7 @@ Partial Public Class cAnalyse
                 Group By a.idMag Into pv = Sum(a.prixVente * a.quantite)
 
             'récupération du CA réalisé pour la catégorie spécifiée par magasin
-            Dim qtotStockAcc = From a In dbContext.StatVentes _
+            Dim qtotAcc = From a In dbContext.StatVentes _
                             Join m In dbContext.Models On a.idMod Equals m.id _
                             Join c In dbContext.Mod_Crits On m.id Equals c.idMod _
                             Where a.heure <> "0" And a.date >= cfg.StartDateN And a.date < cfg.EndDateN.AddDays(1) And c.idCrit = cfg.idCritAccessoires _
@@ -492,7 +492,7 @@ Partial Public Class cAnalyse
                 If chaineMagList.Contains(c.idMag) Then caChaine += c.pv
             Next
 
-            For Each c In qtotStockAcc
+            For Each c In qtotAcc
                 If chaineMagList.Contains(c.idMag) Then caAccessoiresChaine += c.pv
             Next
 
@@ -504,7 +504,7 @@ Partial Public Class cAnalyse
                 ' The chain accessory share is written only when the chain accessory CA is
                 ' non-zero.
                 If caAccessoiresChaine <> 0 Then mySheet(rowAccessoires, 0).Value = caAccessoiresChaine / caChaine
-                Dim cc = qtotStockAcc.FirstOrDefault(Function(a) a.idMag = idMag)
+                Dim cc = qtotAcc.FirstOrDefault(Function(a) a.idMag = idMag)
                 If cc Is Nothing OrElse cc.pv = 0 Then
                     mySheet(rowAccessoires, 1).Value = 0
                 Else
